@@ -1,0 +1,5 @@
+Public Enum ConfigurationServerType
+    FILESERVER
+    WEBSERVER
+    FTPSERVER
+End Enum
