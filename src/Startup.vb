@@ -165,7 +165,7 @@ Public Module Startup
     Private Sub StartApplication(args As String())
         Dim MainAssembly As Reflection.Assembly = Reflection.Assembly.LoadFile(FullyQualifiedFileName(C_MAIN_ASSEMBLY_FILENAME))
         Dim MainAssemblyClassToCreate As Object
-        MainAssemblyClassToCreate = AppDomain.CurrentDomain.CreateInstanceFromAndUnwrap(C_MAIN_ASSEMBLY_FILENAME, C_MAIN_CLASSNAMETOCREATE)
+        MainAssemblyClassToCreate = AppDomain.CurrentDomain.CreateInstanceFromAndUnwrap(FullyQualifiedFileName(C_MAIN_ASSEMBLY_FILENAME), C_MAIN_CLASSNAMETOCREATE)
         MainAssemblyClassToCreate.Start(args)
     End Sub
 

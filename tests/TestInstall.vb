@@ -25,9 +25,12 @@ Public Module TestInstall
         Info.RedirectStandardOutput = True
         Info.WorkingDirectory = WorkingDirectory
         Using Launcher As Process = Process.Start(Info)
-            Dim Output As String = Launcher.StandardOutput.ReadToEnd()
-            Assert.True(Launcher.WaitForExit(60000), "Personify.exe did not exit")
-            Return Output
+            Dim Output As Task(Of String) = Launcher.StandardOutput.ReadToEndAsync()
+            If Not Output.Wait(60000) Then
+                Launcher.Kill()
+                Assert.True(False, "Personify.exe did not finish; is a message box open?")
+            End If
+            Return Output.Result
         End Using
     End Function
 
