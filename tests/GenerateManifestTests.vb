@@ -17,7 +17,7 @@ Public Class GenerateManifestTests
 
         Dim Manifest As New DataSet
         Manifest.ReadXml(Path.Combine(Release, "Personify.Manifest.xml"))
-        Dim Versions = Manifest.Tables(0).Rows.Cast(Of DataRow).ToDictionary(Function(Row) CStr(Row("FileName")), Function(Row) If(IsDBNull(Row("FileVersion")), "", CStr(Row("FileVersion"))))
+        Dim Versions = Manifest.Tables(0).Rows.Cast(Of DataRow).ToDictionary(Function(Row) CStr(Row("FileName")), Function(Row) CStr(Row("FileVersion")))
         Assert.Equal({"Data.xml", "Library.dll", "Library.dll.xml", "Logo.jpg"}, Versions.Keys.OrderBy(Function(Name) Name, StringComparer.Ordinal))
         Assert.Equal(AssemblyName.GetAssemblyName(Library).Version.ToString, Versions("Library.dll"))
         Assert.Equal("", Versions("Library.dll.xml"))

@@ -93,7 +93,7 @@ Public Class UpdateTests
                                               End If
                                               Context.Response.Close()
                                           Loop
-                                      Catch ex As Exception When Not Server.IsListening
+                                      Catch ex As Exception ' the server was stopped
                                       End Try
                                   End Sub)
         Serving.IsBackground = True
