@@ -50,7 +50,7 @@ Public Class ConfigurationLocationDialog
                 MessageBox.Show(String.Format("{0} is an invalid path.", txtFileServerUNC.Text), "Set Additional Configuration Information Location", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         ElseIf rbWebServer.Checked Then
-            If txtWebServerPath.Text.ToLower.StartsWith("http://") Then
+            If txtWebServerPath.Text.ToLower.StartsWith("http://") OrElse txtWebServerPath.Text.ToLower.StartsWith("https://") Then
                 Return True
             Else
                 ' This falls through and returns False, so the first OK only adds the prefix and a
@@ -90,7 +90,7 @@ Public Class ConfigurationLocationDialog
             Return _ConfigurationLocation
         End Get
         Set(ByVal Value As String)
-            If Value.StartsWith("http://") Then
+            If Value.StartsWith("http://") OrElse Value.StartsWith("https://") Then
                 rbWebServer.Checked = True
                 txtWebServerPath.Text = Value
             Else
@@ -108,10 +108,11 @@ Public Class ConfigurationLocationDialog
 
     Private Sub CheckboxCheckChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbFileServer.CheckedChanged, rbWebServer.CheckedChanged
         '2 radiobuttons - file server, web server
-        'these are visual selection elements only
+        'these enable the boxes of the checked option, and the OK button follows its box
         txtFileServerUNC.Enabled = rbFileServer.Checked
         btnBrowseNetworkPath.Enabled = rbFileServer.Checked
         txtWebServerPath.Enabled = rbWebServer.Checked
+        TextBoxTextChanged(sender, e)
     End Sub
 
     Private Sub TextBoxTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFileServerUNC.TextChanged, txtWebServerPath.TextChanged

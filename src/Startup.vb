@@ -141,6 +141,9 @@ Public Module Startup
             Catch ex As WebDownLoadException
                 MessageBox.Show(ex.Message, "Personify Automatic Updates Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 Exit Sub
+            Catch ex As Exception
+                MessageBox.Show(String.Format("An error occured while checking for Personify Automatic Updates. The error reported was {0}{1}", Environment.NewLine, ex.Message), "Personify Automatic Updates Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                Exit Sub
             End Try
         End If  'PerformUpdateCheck?
 
@@ -240,7 +243,12 @@ Public Module Startup
 
         Select Case Path.GetExtension(CStr(DR("FileName"))).ToLower
             Case ".dll", ".exe"
-                AssemblyVersion = AssemblyName.GetAssemblyName(FullyQualifiedFileName(CStr(DR("FileName"))))
+                Try
+                    AssemblyVersion = AssemblyName.GetAssemblyName(FullyQualifiedFileName(CStr(DR("FileName"))))
+                Catch ex As BadImageFormatException
+                    'A native (non-managed) file has no assembly version; only its date is compared
+                    AssemblyVersion = Nothing
+                End Try
                 If AssemblyVersion IsNot Nothing Then
                     If Not CStr(DR("FileVersion")).Trim = AssemblyVersion.Version.ToString.Trim Then
                         Return True
@@ -324,7 +332,12 @@ Public Module Startup
         ' Open the configuration file if necessary
         If _XMLConfigurationDoc Is Nothing Then
             _XMLConfigurationDoc = New XmlDocument
-            _XMLConfigurationDoc.Load(FullyQualifiedFileName(C_ADDITIONAL_CONFIG_FILENAME))
+            If File.Exists(FullyQualifiedFileName(C_ADDITIONAL_CONFIG_FILENAME)) Then
+                _XMLConfigurationDoc.Load(FullyQualifiedFileName(C_ADDITIONAL_CONFIG_FILENAME))
+            Else
+                'Before the file exists start from an empty setting; SaveSetting creates the file
+                _XMLConfigurationDoc.LoadXml(String.Format("<configuration><appSettings><add key=""{0}"" value="""" /></appSettings></configuration>", C_CONFIGURATIONFILELOCATION_KEY))
+            End If
         End If
     End Sub
 
@@ -466,8 +479,13 @@ Public Module Startup
                         FileVersion = String.Empty
                     Else
                         IsValidConfigFile = True
-                        AssemblyVersion = New AssemblyName(AssemblyName.GetAssemblyName(FileName).FullName)
-                        FileVersion = AssemblyVersion.Version.ToString
+                        Try
+                            AssemblyVersion = New AssemblyName(AssemblyName.GetAssemblyName(FileName).FullName)
+                            FileVersion = AssemblyVersion.Version.ToString
+                        Catch ex As BadImageFormatException
+                            'A native (non-managed) file has no assembly version; it is listed with its date only
+                            FileVersion = String.Empty
+                        End Try
                     End If
                 Case ".xml"
                     'If file is an XML then always include file as part of the configuration file except for the manifest file itself.

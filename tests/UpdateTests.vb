@@ -4,11 +4,12 @@ Imports System.Reflection
 Imports System.Threading
 Imports System.Xml
 
+<Collection("Build folder")>
 Public Class UpdateTests
 
     Private Shared ReadOnly LogoDate As New DateTime(2021, 6, 1, 12, 0, 0)
 
-    ' An install of Personify.exe and the stand-in at version 1.0.0.0, with its update location set.
+    ' An install of Personify.exe, the stand-in at version 1.0.0.0 and a native dll, with its update location set.
     Private Shared Function NewInstall(Location As String) As String
         Dim Install As String = CopyFromBuild(Directory.CreateDirectory(Path.Combine(NewFolder(), "install")).FullName,
                                               "Personify.exe", "Personify.exe.config", "Personify.ConfigurationLocation.xml", "Personify.AutomaticUpdates.dll")
@@ -18,10 +19,11 @@ Public Class UpdateTests
         Settings.SelectSingleNode("//add[@key='ConfigurationFileLocation']/@value").Value = Location
         Settings.Save(SettingsFile)
         File.WriteAllText(Path.Combine(Install, "Current.jpg"), "installed")
+        File.WriteAllText(Path.Combine(Install, "Native.dll"), "not an assembly")
         Return Install
     End Function
 
-    ' An update location holding release 2 of the stand-in, a new config, a new picture and an older one, with its manifest.
+    ' An update location holding release 2 of the stand-in, a new config, a new picture, an older one and a native dll, with its manifest.
     Private Shared Function NewRelease(ParamArray ExtraManifestRows() As String) As String
         Dim Release As String = CopyFromBuild(Directory.CreateDirectory(Path.Combine(NewFolder(), "release")).FullName, "Personify.exe")
         File.Copy(Path.Combine(BuildFolder, "Release2", "Personify.AutomaticUpdates.dll"), Path.Combine(Release, "Personify.AutomaticUpdates.dll"))
@@ -30,6 +32,7 @@ Public Class UpdateTests
         File.SetLastWriteTime(Path.Combine(Release, "Logo.jpg"), LogoDate)
         File.WriteAllText(Path.Combine(Release, "Current.jpg"), "release 2")
         File.SetLastWriteTime(Path.Combine(Release, "Current.jpg"), New DateTime(2020, 1, 1))
+        File.WriteAllText(Path.Combine(Release, "Native.dll"), "not an assembly")
         RunPersonify(Release, Release, "/generatemanifest")
 
         Dim ManifestFile As String = Path.Combine(Release, "Personify.Manifest.xml")
