@@ -15,7 +15,7 @@ Public Class ConfigurationLocationDialog
 
         ' Run both handlers once so the enabled states and the OK button match the loaded value
         ' even when setting it raised no change event, as with an empty value.
-        CheckboxCheckChanged(Me, System.EventArgs.Empty)
+        RadioButtonCheckedChanged(Me, System.EventArgs.Empty)
         TextBoxTextChanged(Me, System.EventArgs.Empty)
     End Sub
 
@@ -73,7 +73,6 @@ Public Class ConfigurationLocationDialog
             End If
             DialogResult = Windows.Forms.DialogResult.OK
             Close()
-        Else
         End If
     End Sub
 
@@ -106,7 +105,7 @@ Public Class ConfigurationLocationDialog
         Close()
     End Sub
 
-    Private Sub CheckboxCheckChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbFileServer.CheckedChanged, rbWebServer.CheckedChanged
+    Private Sub RadioButtonCheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbFileServer.CheckedChanged, rbWebServer.CheckedChanged
         '2 radiobuttons - file server, web server
         'these enable the boxes of the checked option, and the OK button follows its box
         txtFileServerUNC.Enabled = rbFileServer.Checked
