@@ -166,7 +166,7 @@ Public Module Startup
     End Sub
 
     Private Sub StartApplication(args As String())
-        Dim MainAssembly As Reflection.Assembly = Reflection.Assembly.LoadFile(FullyQualifiedFileName(C_MAIN_ASSEMBLY_FILENAME))
+        Reflection.Assembly.LoadFile(FullyQualifiedFileName(C_MAIN_ASSEMBLY_FILENAME))
         Dim MainAssemblyClassToCreate As Object
         MainAssemblyClassToCreate = AppDomain.CurrentDomain.CreateInstanceFromAndUnwrap(FullyQualifiedFileName(C_MAIN_ASSEMBLY_FILENAME), C_MAIN_CLASSNAMETOCREATE)
         MainAssemblyClassToCreate.Start(args)
@@ -291,7 +291,7 @@ Public Module Startup
             ' Get the list item -> value
             Dim AddNode As XmlElement = CType(ConfigurationFileLocationNode.SelectSingleNode(String.Format("//add[@key='{0}']", Key)), XmlElement)
             If (Not AddNode Is Nothing) AndAlso (Not AddNode.Attributes Is Nothing) Then
-                Return CType(AddNode.Attributes("value").Value, String)
+                Return AddNode.Attributes("value").Value
             Else
                 Return String.Empty
             End If
@@ -480,7 +480,7 @@ Public Module Startup
                     Else
                         IsValidConfigFile = True
                         Try
-                            AssemblyVersion = New AssemblyName(AssemblyName.GetAssemblyName(FileName).FullName)
+                            AssemblyVersion = AssemblyName.GetAssemblyName(FileName)
                             FileVersion = AssemblyVersion.Version.ToString
                         Catch ex As BadImageFormatException
                             'A native (non-managed) file has no assembly version; it is listed with its date only
