@@ -13,10 +13,9 @@ Public Class ConfigurationLocationDialog
         Me.New()
         Me.ConfigurationLocation = InitialConfigurationLocation
 
-        ' Run both handlers once so the enabled states and the OK button match the loaded value
-        ' even when setting it raised no change event, as with an empty value.
+        ' Run the handler once (it also runs TextBoxTextChanged) so the enabled states and the OK button
+        ' match the loaded value even when setting it raised no change event, as with an empty value.
         RadioButtonCheckedChanged(Me, System.EventArgs.Empty)
-        TextBoxTextChanged(Me, System.EventArgs.Empty)
     End Sub
 
     Private Sub BrowseFileSystem()
